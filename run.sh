@@ -1,7 +1,7 @@
 #!/bin/bash
 # Starts the program as a user runs it: builds what is missing, then on $DISPLAY (or a new Xvfb at
-# 1920x1080) starts openbox, xcompmgr, a tray (trayer), the sidebar stand-in and the program
-# with mono. Ends what it started when the program exits.
+# 1920x1080) starts openbox, xcompmgr, the sidebar stand-in, the program with mono and then a
+# tray (trayer). Ends what it started when the program exits.
 cd "$(dirname "$0")" || exit 1
 exe=src/bin/Debug/net48/SidebarHideShow.exe
 [ -e $exe ] || dotnet build src -v q || exit 1
@@ -17,9 +17,15 @@ fi
 openbox &
 await xprop -root _NET_SUPPORTING_WM_CHECK
 xcompmgr &
-trayer --edge top --align left --widthtype request --height 24 &
-await xwininfo -name panel
 stubs/out/sidebar &
-await xwininfo -name Sidebar
+mapped() { xwininfo -name Sidebar | grep -q IsViewable; }
+await mapped
+clients=$(xprop -root _NET_CLIENT_LIST)
+shown() { [ "$(xprop -root _NET_CLIENT_LIST)" != "$clients" ]; }
 LD_LIBRARY_PATH=stubs/out mono $exe &
-wait $!
+program=$!
+# The tray starts once the main form is shown: the form docks its tray icon while it starts and
+# removes it at load, and a tray that docks it after that removal keeps the icon.
+await shown
+trayer --edge top --align left --widthtype request --height 24 &
+wait $program

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The desktop that run.sh starts, on the display that the test command gives: openbox, xcompmgr
-''' and trayer for the class of tests, and for each test the sidebar stand-in and the program.
+''' The desktop that run.sh starts, on the display that the test command gives: openbox and
+''' xcompmgr for the class of tests, and for each test the sidebar stand-in, the program and trayer.
 ''' Results are read from X with xwininfo, xprop and import; the pointer is moved with xdotool.
 ''' </summary>
 Public Class Desktop
@@ -13,25 +13,24 @@ Public Class Desktop
         started.Add(Start("openbox"))
         WaitFor(Function() Run("xprop", "-root _NET_CLIENT_LIST").Contains("="))
         started.Add(Start("xcompmgr"))
-        started.Add(Start("trayer --edge top --align left --widthtype request --height 24"))
-        WaitFor(Function() Run("xwininfo", "-name panel").Contains("Width"))
     End Sub
 
-    ''' <summary>Starts the sidebar stand-in, unless left out, and the program; returns the program.</summary>
+    ''' <summary>Starts the sidebar stand-in, unless left out, the program and the tray; returns the program.</summary>
     Public Shared Function StartProgram(started As List(Of Process), sidebar As Boolean) As Process
         If sidebar Then
             started.Add(Start(Root & "stubs/out/sidebar"))
             WaitFor(AddressOf Mapped)
         End If
-        ' The program starts with the pointer over the sidebar, so that each test's first move is one,
-        ' and with the tray empty of an earlier test's icon.
+        ' The program starts with the pointer over the sidebar, so that each test's first move is one.
         Move(1850, 300)
-        WaitFor(Function() Not TrayIcon())
         Dim clients = Run("xprop", "-root _NET_CLIENT_LIST")
         started.Add(Start("env LD_LIBRARY_PATH=" & Root & "stubs/out mono " & Root & "src/bin/Debug/net48/SidebarHideShow.exe"))
-        ' The main form is managed once it is shown, after Form1_Load.
+        Dim program = started.Last()
+        ' The main form is managed once it is shown, after Form1_Load; then the tray starts.
         WaitFor(Function() Run("xprop", "-root _NET_CLIENT_LIST").Length > clients.Length)
-        Return started.Last()
+        started.Add(Start("trayer --edge top --align left --widthtype request --height 24"))
+        WaitFor(Function() Run("xwininfo", "-name panel").Contains("Width"))
+        Return program
     End Function
 
     Private Shared Function Start(command As String) As Process
