@@ -14,7 +14,7 @@ if [ -z "$DISPLAY" ]; then
     await test -s stubs/out/display
     export DISPLAY=:$(cat stubs/out/display)
 fi
-openbox &
+openbox --config-file openbox-rc.xml &
 await xprop -root _NET_SUPPORTING_WM_CHECK
 xcompmgr &
 stubs/out/sidebar &

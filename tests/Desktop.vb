@@ -10,7 +10,7 @@ Public Class Desktop
     Private ReadOnly started As New List(Of Process)
 
     Public Sub New()
-        started.Add(Start("openbox"))
+        started.Add(Start("openbox --config-file " & Root & "openbox-rc.xml"))
         WaitFor(Function() Run("xprop", "-root _NET_CLIENT_LIST").Contains("="))
         started.Add(Start("xcompmgr"))
     End Sub
@@ -104,6 +104,11 @@ Public Class Desktop
 
     Public Shared Function MenuOpen() As Boolean
         Return Item("Block").HasValue
+    End Function
+
+    ''' <summary>The menu is open and active, so that a click outside deactivates it.</summary>
+    Public Shared Function MenuActive() As Boolean
+        Return Run("xwininfo", "-tree -id " & Run("xdotool", "getactivewindow").Trim()).Contains("""Block""")
     End Function
 
     ''' <summary>Clicks the item right of its text, where a menu at the right edge lies over the sidebar.</summary>

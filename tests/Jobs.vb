@@ -18,7 +18,7 @@ Public Class Jobs
 
     Private Function OpenMenu(x As Integer, y As Integer) As Boolean
         Click(x, y, 3)
-        Return WaitFor(AddressOf MenuOpen)
+        Return WaitFor(AddressOf MenuActive)
     End Function
 
     ''' <summary>Hides the sidebar with the Hide item of the menu opened on it.</summary>
@@ -89,7 +89,7 @@ Public Class Jobs
         Run("xprop", "-name Sidebar -f _NET_WM_STRUT 32c -set _NET_WM_STRUT 0,150,0,0")
         Assert.True(Strut())
         ClickTrayIcon()
-        Assert.True(WaitFor(AddressOf MenuOpen))
+        Assert.True(WaitFor(AddressOf MenuActive))
         Choose("UnDock")
         Assert.True(WaitFor(Function() Not Strut()))
         Assert.True(WaitFor(AddressOf Mapped))
@@ -100,7 +100,7 @@ Public Class Jobs
         StartProgram()
         HideByMenu()
         ClickTrayIcon()
-        Assert.True(WaitFor(AddressOf MenuOpen))
+        Assert.True(WaitFor(AddressOf MenuActive))
         Choose("Show")
         Assert.True(WaitFor(AddressOf Mapped))
         Assert.True(WaitFor(Function() Not TrayIcon()))
@@ -119,7 +119,7 @@ Public Class Jobs
         HideByMenu()
         Assert.True(WaitFor(AddressOf TrayIcon))
         ClickTrayIcon()
-        Assert.True(WaitFor(AddressOf MenuOpen))
+        Assert.True(WaitFor(AddressOf MenuActive))
         ' At the top left the menu passes no edge and stays at the pointer.
         Dim block = Item("Block").Value
         Assert.InRange(block.X - 16, 12, 22)
@@ -131,7 +131,7 @@ Public Class Jobs
         StartProgram()
         HideByMenu()
         ClickTrayIcon()
-        Assert.True(WaitFor(AddressOf MenuOpen))
+        Assert.True(WaitFor(AddressOf MenuActive))
         Choose("Exit")
         Assert.True(program.WaitForExit(10000))
         Assert.True(Mapped())
@@ -169,7 +169,7 @@ Public Class Jobs
         Move(1919, 500)
         Assert.False(WaitFor(AddressOf Mapped, 1000))
         ClickTrayIcon()
-        Assert.True(WaitFor(AddressOf MenuOpen))
+        Assert.True(WaitFor(AddressOf MenuActive))
         Choose("Block")
         Assert.True(WaitFor(AddressOf Mapped))
         Move(1000, 500)
@@ -184,6 +184,7 @@ Public Class Jobs
         ' Hide finds no window and leaves the state shown, so right-click still opens the menu.
         Assert.True(OpenMenu(1000, 500))
         Choose("Hide")
+        Assert.True(WaitFor(AddressOf TrayIcon))
         Assert.True(OpenMenu(1000, 500))
         Assert.False(program.HasExited)
     End Sub
