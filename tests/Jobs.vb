@@ -57,13 +57,13 @@ Public Class Jobs
     End Sub
 
     <Fact>
-    Public Sub RightClickOpensMenuLeftOfPointerWithHighlight()
+    Public Sub RightClickAtBottomRightOpensMenuMovedInsideWithHighlight()
         StartProgram()
-        Assert.True(OpenMenu(1850, 500))
+        Assert.True(OpenMenu(1850, 1050))
+        ' Moved left and up by its own size, as it would pass the right and bottom edges.
         Dim block = Item("Block").Value
-        ' Moved left by its own size, as it would pass the right edge; not moved up.
         Assert.InRange(block.X - 16, 1850 - 120, 1850 - 94)
-        Assert.InRange(block.Y, 500, 510)
+        Assert.InRange(block.Y + 108, 1050 - 20, 1050)
         Dim undock = Item("UnDock").Value
         Dim normal = Pixel(undock.X + 60, undock.Y + 10)
         Move(undock.X + 60, undock.Y + 10)
@@ -111,6 +111,9 @@ Public Class Jobs
         StartProgram()
         HideByMenu()
         Assert.True(WaitFor(AddressOf TrayIcon))
+        ' The tray icon is the way back to the menu: right-click opens it only while shown.
+        Click(1850, 500, 3)
+        Assert.False(WaitFor(AddressOf MenuOpen, 1000))
     End Sub
 
     <Fact>
@@ -149,15 +152,6 @@ Public Class Jobs
         Assert.False(program.HasExited)
         Assert.True(WaitFor(Function() Not Mapped()))
         Assert.True(WaitFor(Function() Not TrayIcon()))
-    End Sub
-
-    <Fact>
-    Public Sub MenuAtBottomRightMovesLeftAndUpBySize()
-        StartProgram()
-        Assert.True(OpenMenu(1850, 1050))
-        Dim block = Item("Block").Value
-        Assert.InRange(block.X - 16, 1850 - 120, 1850 - 94)
-        Assert.InRange(block.Y + 108, 1050 - 20, 1050)
     End Sub
 
     <Fact>
