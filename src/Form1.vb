@@ -60,6 +60,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Mouse_moved(ByVal X As Integer, ByVal Y As Integer) Handles Mouse.moved
+        ' The event arrives on the polling thread. It is handled on the form's own thread, since
+        ' Show_W and the menu items change the tray icon, which hangs when done from another.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Integer, Integer)(AddressOf Mouse_moved), X, Y)
+            Exit Sub
+        End If
         ' While Block is on, pointer movement neither shows nor hides the sidebar.
         If blockX Then
             Exit Sub
@@ -75,6 +81,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Mouse_RMouseClick(ByVal X As Integer, ByVal Y As Integer) Handles Mouse.RMouseClick
+        ' As with moves, the menu opens on the form's own thread, and the polling thread waits
+        ' until it closes.
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Integer, Integer)(AddressOf Mouse_RMouseClick), X, Y)
+            Exit Sub
+        End If
         If HideShow And X >= sidebar.rc.left Then
             OpenMenu(X, Y)
         End If
@@ -114,6 +126,7 @@ Partial Public Class Form1
             Case 4
                 Me.Close()
         End Select
+        new_Menu.Dispose()
 
     End Sub
 

@@ -54,6 +54,11 @@ Public Class Jobs
         Assert.False(WaitFor(AddressOf Mapped, 1000))
         Move(1916, 500)
         Assert.True(WaitFor(AddressOf Mapped))
+        ' After the Hide item the pointer shows it too, and the tray icon goes.
+        HideByMenu()
+        Move(1916, 500)
+        Assert.True(WaitFor(AddressOf Mapped))
+        Assert.True(WaitFor(Function() Not TrayIcon()))
     End Sub
 
     <Fact>
