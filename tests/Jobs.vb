@@ -1,6 +1,7 @@
 ''' <summary>
-''' One test a job of JOBS.md, then the rules they rest on, each through the program as run.sh
-''' starts it. The sidebar stand-in is docked at x 1770 to 1920 of the 1920x1080 screen.
+''' One test for each thing the program does, then the rules they rest on, each through the
+''' program as run.sh starts it. The sidebar stand-in is docked at x 1770 to 1920 of the
+''' 1920x1080 screen.
 ''' </summary>
 Public Class Jobs
     Implements IClassFixture(Of Desktop), IDisposable
